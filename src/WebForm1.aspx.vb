@@ -166,6 +166,7 @@ Public Class WebForm1
                     .TransactionSeries = Me.ViewState("IndentSeries") ' BillSeries
                     .IsPending = Me.ViewState("Status")
                     .Type = Me.ViewState("Type")
+                    .Connection = con
                     ErrChk = "8"
                     ' CreatePrint runs while the Using connection is still open.
                     report = s.CreatePrint()
@@ -185,6 +186,7 @@ Public Class WebForm1
                     .TransactionSeries = Me.ViewState("IndentSeries")
                     .Type = Me.ViewState("Type")
                     .Type = Me.ViewState("Type")
+                    .Connection = con
                 End With
                 Dim o As Object = w.CreatePrint()
                 Me.rptViewer.Report = o
