@@ -46,32 +46,32 @@ Public Class ElteRia
 
             Dim bTitle As New StringBuilder
             ' Row 0 of "Store" must exist, or this throws and is reported with marker 3.
-            If (DS.Tables("Store").Rows(0).Item("StoreBrandName") <> "" And (DS.Tables("Store").Rows(0).Item("StoreBrandName")) IsNot Nothing) Then
+            If (Not IsDBNull(DS.Tables("Store").Rows(0).Item("StoreBrandName")) AndAlso DS.Tables("Store").Rows(0).Item("StoreBrandName") <> "") Then
 
                 bTitle.Append((DS.Tables("Store").Rows(0).Item("StoreBrandName")) & vbNewLine)
 
             End If
-            If (DS.Tables("Store").Rows(0).Item("Address1") <> "" And (DS.Tables("Store").Rows(0).Item("Address1")) IsNot Nothing) Then
+            If (Not IsDBNull(DS.Tables("Store").Rows(0).Item("Address1")) AndAlso DS.Tables("Store").Rows(0).Item("Address1") <> "") Then
 
                 bTitle.Append((DS.Tables("Store").Rows(0).Item("Address1")) & "," & vbNewLine)
 
             End If
-            If (DS.Tables("Store").Rows(0).Item("Address2") <> "" And (DS.Tables("Store").Rows(0).Item("Address2")) IsNot Nothing) Then
+            If (Not IsDBNull(DS.Tables("Store").Rows(0).Item("Address2")) AndAlso DS.Tables("Store").Rows(0).Item("Address2") <> "") Then
 
                 bTitle.Append((DS.Tables("Store").Rows(0).Item("Address2")) & "," & vbNewLine)
 
             End If
-            If (DS.Tables("Store").Rows(0).Item("Address3") <> "" And (DS.Tables("Store").Rows(0).Item("Address3")) IsNot Nothing) Then
+            If (Not IsDBNull(DS.Tables("Store").Rows(0).Item("Address3")) AndAlso DS.Tables("Store").Rows(0).Item("Address3") <> "") Then
 
-                bTitle.Append((DS.Tables("Store").Rows(0).Item("Address3")))
+                bTitle.Append((DS.Tables("Store").Rows(0).Item("Address3")) & "," & vbNewLine)
 
             End If
-            If (DS.Tables("Store").Rows(0).Item("CityName") <> "" And (DS.Tables("Store").Rows(0).Item("CityName")) IsNot Nothing) Then
+            If (Not IsDBNull(DS.Tables("Store").Rows(0).Item("CityName")) AndAlso DS.Tables("Store").Rows(0).Item("CityName") <> "") Then
 
                 bTitle.Append((DS.Tables("Store").Rows(0).Item("CityName")))
 
                 ' The pincode is added only when a city is present, as "City-Pincode".
-                If DS.Tables("Store").Rows(0).Item("Pincode") <> "" Then
+                If Not IsDBNull(DS.Tables("Store").Rows(0).Item("Pincode")) AndAlso DS.Tables("Store").Rows(0).Item("Pincode") <> "" Then
 
                     bTitle.Append(("-") & DS.Tables("Store").Rows(0).Item("Pincode"))
                 End If
@@ -87,7 +87,7 @@ Public Class ElteRia
             RIndent.cellDate.Text = ": " & DS.Tables("Indent").Rows(0).Item("IndentDate")
             RIndent.cellFromStore.Text = ": " & (DS.Tables("Indent").Rows(0).Item("StoreName"))
             ' With no warehouse name, the cell keeps whatever text it already had.
-            If DS.Tables("Indent").Rows(0).Item("WarehouseName") <> "" Then
+            If Not IsDBNull(DS.Tables("Indent").Rows(0).Item("WarehouseName")) AndAlso DS.Tables("Indent").Rows(0).Item("WarehouseName") <> "" Then
 
 
                 RIndent.cellToStore.Text = ": " & (DS.Tables("Indent").Rows(0).Item("WarehouseName"))

@@ -4,13 +4,13 @@ DROP TABLE IF EXISTS StoreOption, IndentDetail, Indent, Product, Warehouse, Stor
 CREATE TABLE Store (
     StoreCode integer PRIMARY KEY,
     StoreName varchar(100) NOT NULL,
-    StoreBrandName varchar(100) NOT NULL DEFAULT '',
+    StoreBrandName varchar(100) DEFAULT '',
     StoreAbbrevation varchar(10) NOT NULL DEFAULT '',
-    Address1 varchar(100) NOT NULL DEFAULT '',
-    Address2 varchar(100) NOT NULL DEFAULT '',
-    Address3 varchar(100) NOT NULL DEFAULT '',
-    CityName varchar(50) NOT NULL DEFAULT '',
-    Pincode varchar(10) NOT NULL DEFAULT ''
+    Address1 varchar(100) DEFAULT '',
+    Address2 varchar(100) DEFAULT '',
+    Address3 varchar(100) DEFAULT '',
+    CityName varchar(50) DEFAULT '',
+    Pincode varchar(10) DEFAULT ''
 );
 
 CREATE TABLE StoreOption (
@@ -40,7 +40,7 @@ CREATE TABLE Indent (
     IndentSeries varchar(5) NOT NULL,
     IndentNo integer NOT NULL,
     IndentDate date NOT NULL,
-    WarehouseCode integer NOT NULL REFERENCES Warehouse,
+    WarehouseCode integer REFERENCES Warehouse,
     Remarks varchar(200) NOT NULL DEFAULT '',
     PRIMARY KEY (StoreCode, IndentSeries, IndentNo, IndentDate)
 );

@@ -29,7 +29,7 @@ Namespace Global.Fennoren.Print.AbstractIndent
                  "WHERE d.StoreCode = @StoreCode AND d.IndentSeries = @Series AND d.IndentNo = @Number AND d.IndentDate = @Date ORDER BY d.Sno")
             Fill(DS, "Store", "SELECT * FROM Store WHERE StoreCode = @StoreCode")
             Fill(DS, "Indent", "SELECT i.IndentDate, s.StoreName, w.WarehouseName, i.Remarks FROM Indent i " &
-                 "JOIN Store s ON s.StoreCode = i.StoreCode JOIN Warehouse w ON w.WarehouseCode = i.WarehouseCode " &
+                 "JOIN Store s ON s.StoreCode = i.StoreCode LEFT JOIN Warehouse w ON w.WarehouseCode = i.WarehouseCode " &
                  "WHERE i.StoreCode = @StoreCode AND i.IndentSeries = @Series AND i.IndentNo = @Number AND i.IndentDate = @Date")
         End Sub
 

@@ -56,6 +56,16 @@ Public Class WebForm1
             End If
 
             ErrChk = "2"
+            ' These view state entries are rewritten on every request, so the report always uses
+            ' these values.
+            Me.ViewState("StoreCode") = 2
+            Me.ViewState("IndentDate") = "2015-07-21"
+            Me.ViewState("IndentNo") = 1
+            Me.ViewState("IndentSeries") = "IA"
+            Me.ViewState("RegionCode") = 2
+            Me.ViewState("Type") = "Indent"
+            Me.ViewState("Status") = True
+
             If Not IsPostBack Then
 
 
@@ -111,16 +121,6 @@ Public Class WebForm1
                     globalReporttoolbox.Elements.Add(listelement1)
                 End If
             End If
-
-            ' These view state entries are rewritten on every request, so the report always uses
-            ' these values.
-            Me.ViewState("StoreCode") = 2
-            Me.ViewState("IndentDate") = "2015-07-21"
-            Me.ViewState("IndentNo") = 1
-            Me.ViewState("IndentSeries") = "IA"
-            Me.ViewState("RegionCode") = 2
-            Me.ViewState("Type") = "Indent"
-            Me.ViewState("Status") = True
 
             FilePath = ""
 
@@ -181,9 +181,11 @@ Public Class WebForm1
                 Dim w As IIndentPrint = IndentFormatFactory.PlugFormat(Me.ViewState("PlugFormatText"))
                 With w
                     .StoreCode = Me.ViewState("StoreCode")
+                    .RegionCode = Me.ViewState("RegionCode")
                     .TransactionDate = Me.ViewState("IndentDate")
                     .TransactionNumber = Me.ViewState("IndentNo")
                     .TransactionSeries = Me.ViewState("IndentSeries")
+                    .IsPending = Me.ViewState("Status")
                     .Type = Me.ViewState("Type")
                     .Type = Me.ViewState("Type")
                     .Connection = con

@@ -32,12 +32,11 @@ Public Class PageTests
 
     <Fact>
     Public Sub ExportOptionCutsBothToolbarsToPdf()
-        ' On a first request the page asks for the option of store 0, as its StoreCode is not yet in view state.
-        Execute("INSERT INTO StoreOption VALUES (0, 'AllowUserExport', '1')")
+        Execute("INSERT INTO StoreOption VALUES (2, 'AllowUserExport', '1')")
         Try
             Assert.Equal({"<option value=""pdf"">Pdf</option>", "<option value=""pdf"">Pdf</option>"}, FormatLists())
         Finally
-            Execute("DELETE FROM StoreOption WHERE StoreCode = 0")
+            Execute("DELETE FROM StoreOption WHERE StoreCode = 2")
         End Try
         Assert.All(FormatLists(), Sub(list) Assert.Equal(5, Regex.Matches(list, "<option").Count))
     End Sub
