@@ -7,7 +7,7 @@ Public Class ElteRia
     Inherits IndentPrint
     Dim DS As New DataSet
     Dim ClientName As String
-    Dim RIndent As RZenbeDex
+    Dim RIndent As IndentReport
     Dim Pc As Integer
     Dim ErrorCheck As String = ""
 
@@ -19,7 +19,7 @@ Public Class ElteRia
 
             ' A new report per call keeps the data bindings below from being added twice to the
             ' same cells.
-            RIndent = New RZenbeDex
+            RIndent = New IndentReport
             LoadIndentData(DS)
 
             ErrorCheck = "2"

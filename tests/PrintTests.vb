@@ -5,7 +5,7 @@ Imports Npgsql
 
 Public Class PrintTests
     ' Sets the transaction as Page_Load does and prints it through the connection's open transaction.
-    Private Shared Function Print(format As IIndentPrint, con As Common.DbConnection, storeCode As Integer, number As Integer) As RZenbeDex
+    Private Shared Function Print(format As IIndentPrint, con As Common.DbConnection, storeCode As Integer, number As Integer) As IndentReport
         format.StoreCode = storeCode
         format.TransactionDate = #7/21/2015#
         format.TransactionNumber = number

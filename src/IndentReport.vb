@@ -3,7 +3,7 @@ Imports DevExpress.XtraReports.UI
 ''' <summary>
 ''' The indent report: the store's title, the indent's header lines, then one detail line per item under column captions.
 ''' </summary>
-Public Class RZenbeDex
+Public Class IndentReport
     Inherits XtraReport
 
     Public lblTitle As New XRLabel
