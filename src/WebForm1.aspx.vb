@@ -72,15 +72,15 @@ Public Class WebForm1
                 AllowUserToExport = Helper.GetOptionValue4ParamKey("AllowUserExport", CInt(Me.ViewState("StoreCode")), con, Nothing)
                 ' The export-format combo box must be the second-to-last item of each toolbar. If
                 ' the items are reordered, this cast fails.
-                Dim globaloptTbComboBox As DevExpress.XtraReports.Web.ReportToolbarComboBox = rptToolbar.Items(rptToolbar.Items.Count - 2)
-                Dim globalReporttoolbox As DevExpress.XtraReports.Web.ReportToolbarComboBox = Reporttoolbar1.Items(Reporttoolbar1.Items.Count - 2)
+                Dim rptToolbarComboBox As DevExpress.XtraReports.Web.ReportToolbarComboBox = rptToolbar.Items(rptToolbar.Items.Count - 2)
+                Dim reporttoolbar1ComboBox As DevExpress.XtraReports.Web.ReportToolbarComboBox = Reporttoolbar1.Items(Reporttoolbar1.Items.Count - 2)
 
 
                 ' AllowUserToExport 1, 2 or 3 restricts both toolbars to Pdf, Xls or Rtf. Any
                 ' other value leaves the default format list in place.
                 If AllowUserToExport = 1 Then
-                    globaloptTbComboBox.Elements.Clear()
-                    globalReporttoolbox.Elements.Clear()
+                    rptToolbarComboBox.Elements.Clear()
+                    reporttoolbar1ComboBox.Elements.Clear()
 
                     ' Each toolbar gets its own ListElement object, even though both carry the
                     ' same text and value.
@@ -91,11 +91,11 @@ Public Class WebForm1
                     listelement1.Text = "Pdf"
                     listelement1.Value = "pdf"
 
-                    globaloptTbComboBox.Elements.Add(listelement)
-                    globalReporttoolbox.Elements.Add(listelement1)
+                    rptToolbarComboBox.Elements.Add(listelement)
+                    reporttoolbar1ComboBox.Elements.Add(listelement1)
                 ElseIf AllowUserToExport = 2 Then
-                    globaloptTbComboBox.Elements.Clear()
-                    globalReporttoolbox.Elements.Clear()
+                    rptToolbarComboBox.Elements.Clear()
+                    reporttoolbar1ComboBox.Elements.Clear()
 
                     Dim listelement As New DevExpress.XtraReports.Web.ListElement
                     listelement.Text = "Xls"
@@ -104,11 +104,11 @@ Public Class WebForm1
                     listelement1.Text = "Xls"
                     listelement1.Value = "Xls"
 
-                    globaloptTbComboBox.Elements.Add(listelement)
-                    globalReporttoolbox.Elements.Add(listelement1)
+                    rptToolbarComboBox.Elements.Add(listelement)
+                    reporttoolbar1ComboBox.Elements.Add(listelement1)
                 ElseIf AllowUserToExport = 3 Then
-                    globaloptTbComboBox.Elements.Clear()
-                    globalReporttoolbox.Elements.Clear()
+                    rptToolbarComboBox.Elements.Clear()
+                    reporttoolbar1ComboBox.Elements.Clear()
 
                     Dim listelement As New DevExpress.XtraReports.Web.ListElement
                     listelement.Text = "Rtf"
@@ -117,8 +117,8 @@ Public Class WebForm1
                     listelement1.Text = "Rtf"
                     listelement1.Value = "Rtf"
 
-                    globaloptTbComboBox.Elements.Add(listelement)
-                    globalReporttoolbox.Elements.Add(listelement1)
+                    rptToolbarComboBox.Elements.Add(listelement)
+                    reporttoolbar1ComboBox.Elements.Add(listelement1)
                 End If
             End If
 
