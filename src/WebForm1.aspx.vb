@@ -187,11 +187,9 @@ Public Class WebForm1
                     .TransactionSeries = Me.ViewState("IndentSeries")
                     .IsPending = Me.ViewState("Status")
                     .Type = Me.ViewState("Type")
-                    .Type = Me.ViewState("Type")
                     .Connection = con
                 End With
-                Dim o As Object = w.CreatePrint()
-                Me.rptViewer.Report = o
+                Me.rptViewer.Report = w.CreatePrint()
             Else
                 ' On failure after the plug-in is created, the viewer and Reporttoolbar1 are
                 ' hidden and lblResult is shown.
